@@ -1,0 +1,155 @@
+Public Class Form1
+
+    Private _CurrentFileName As String = ""
+    Public ReadOnly Property PrefixURL As String = "http://tinywebdb.appinventor.space/api?user=demo_user&secret=YOUR_SECRET&action="
+    Public Property CurrentFileName As String
+        Get
+            Return _CurrentFileName
+        End Get
+        Set(value As String)
+            _CurrentFileName = value
+            CurrentFile.Text = value
+        End Set
+    End Property
+    Public ReadOnly Property MachineID As String
+        Get
+            Return ReceiverName.Text
+        End Get
+    End Property
+    Public Property NewFileDescription As String
+    Public Property NewFileName As String
+    Public Property HasUpdate As Boolean
+
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+
+    End Sub
+
+    Public Sub UpdateKeyValue(Key As String, Value As String)
+        Dim url As String = PrefixURL & "update&tag=" & Key & "&value=" & Value
+        MakeWebRequest(url, "GET")
+    End Sub
+
+    Public Function GetKeyValue(Key As String) As String
+        Dim url As String = PrefixURL & "get&tag=" & Key
+        Dim result As String = MakeWebRequest(url, "GET")
+        Try
+            Return Trim(Split(result.Remove(result.Length - 1).Remove(0, 1), ":")(1)).Remove(0, 1).Remove(Trim(Split(result.Remove(result.Length - 1).Remove(0, 1), ":")(1)).Remove(0, 1).Length - 1)
+        Catch ex As Exception
+            Return ""
+        End Try
+    End Function
+
+    Public Sub UpdateSubmitLayout()
+        If Not Trim(CurrentFileName) = "" AndAlso My.Computer.FileSystem.FileExists(CurrentFileName) AndAlso Not Trim(Description.Text) = "" Then
+            SendNow.Enabled = False
+        Else
+            SendNow.Enabled = True
+        End If
+    End Sub
+
+    Private Sub FileBrowse_Click(sender As Object, e As EventArgs) Handles FileBrowse.Click
+        If Opener.ShowDialog() = DialogResult.OK Then
+            CurrentFileName = Opener.FileName
+            SendNow.Enabled = True
+        End If
+    End Sub
+
+    Private Sub FileSender_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles FileSender.DoWork
+        Dim base64 As String = ToBase64(CurrentFileName)
+        PromiseData(base64, "D:\base64sending.txt")
+        Dim list As List(Of String) = SplitData(base64, 256)
+        UpdateKeyValue(MachineID & "_hasupdate", "0")
+        UpdateKeyValue(MachineID & "_info", Description.Text)
+        UpdateKeyValue(MachineID & "_uplen", list.Count)
+        Dim s As String = CurrentFileName
+        Dim i As Integer = s.LastIndexOf("\"c)
+        s = s.Substring(i + 1)
+        UpdateKeyValue(MachineID & "_fn", s)
+        For i = 0 To list.Count - 1
+            FileSender.ReportProgress(CInt(i * 100 / list.Count))
+            UpdateKeyValue(MachineID & "_" & i, list(i))
+        Next
+        FileSender.ReportProgress(100)
+        Call MsgBox("发送成功！", vbOKOnly + vbInformation)
+    End Sub
+
+    Private Sub FileReceiver_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles FileReceiver.DoWork
+        Dim len As Integer = Val(GetKeyValue(MachineID & "_uplen"))
+        Dim SB As New Text.StringBuilder
+        For i = 0 To len - 1
+            FileReceiver.ReportProgress(CInt(i * 50 / len))
+            SB.Append(GetKeyValue(MachineID & "_" & i))
+        Next
+        SB.Replace(" ", "+")
+        Dim base64 As String = SB.ToString
+        PromiseData(base64, "D:\base64decoding.txt")
+        FileReceiver.ReportProgress(70)
+        FromBase64(base64, CurrentFileName)
+        FileReceiver.ReportProgress(90)
+        UpdateKeyValue(MachineID & "_hasupdate", "1")
+        FileReceiver.ReportProgress(100)
+        Call MsgBox("接收成功！", vbOKOnly + vbInformation)
+    End Sub
+
+    Private Sub SendNow_Click(sender As Object, e As EventArgs) Handles SendNow.Click
+        StatusText.Text = "请稍等..."
+        FileSender.RunWorkerAsync()
+        SendNow.Enabled = False
+    End Sub
+
+    Private Sub FileSender_ProgressChanged(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles FileSender.ProgressChanged
+        ProgressStatus.Value = e.ProgressPercentage
+        If e.ProgressPercentage >= 100 Then
+            StatusText.Text = "就绪"
+        Else
+            StatusText.Text = "请稍等... (" & e.ProgressPercentage & " %)"
+        End If
+    End Sub
+
+    Private Sub RefreshInfo_Click(sender As Object, e As EventArgs) Handles RefreshInfo.Click
+        RefreshInfo.Enabled = False
+        ProgressStatus.Style = ProgressBarStyle.Marquee
+        StatusText.Text = "检查更新..."
+        UpdateChecker.RunWorkerAsync()
+    End Sub
+
+    Private Sub ReceiveFile_Click(sender As Object, e As EventArgs) Handles ReceiveFile.Click
+        If Saver.ShowDialog() = DialogResult.OK Then
+            StatusText.Text = "请稍等..."
+            CurrentFileName = Saver.FileName
+            FileReceiver.RunWorkerAsync()
+            ReceiveFile.Enabled = False
+        End If
+    End Sub
+
+    Private Sub FileReceiver_ProgressChanged(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles FileReceiver.ProgressChanged
+        ProgressStatus.Value = e.ProgressPercentage
+        If e.ProgressPercentage >= 100 Then
+            StatusText.Text = "就绪"
+        Else
+            StatusText.Text = "请稍等... (" & e.ProgressPercentage & " %)"
+        End If
+    End Sub
+
+    Private Sub UpdateChecker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles UpdateChecker.DoWork
+        If GetKeyValue(MachineID & "_hasupdate") = "0" Then
+            'has update
+            NewFileDescription = "新文件：" & GetKeyValue(MachineID & "_info")
+            NewFileName = GetKeyValue(MachineID & "_fn")
+            HasUpdate = True
+        Else
+            NewFileDescription = ""
+            HasUpdate = False
+        End If
+    End Sub
+
+    Private Sub UpdateChecker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles UpdateChecker.RunWorkerCompleted
+        CurrentFileReceiving.Text = NewFileDescription
+        Saver.FileName =
+            NewFileName
+        ReceiveFile.Enabled = HasUpdate
+        StatusText.Text = "就绪"
+        ProgressStatus.Style = ProgressBarStyle.Blocks
+        RefreshInfo.Enabled = True
+    End Sub
+End Class
