@@ -39,6 +39,34 @@ Public Class Form1
         End Try
     End Function
 
+    Public Function MakeWebRequest(url As String, method As String) As String
+        Dim request As Net.WebRequest = Net.WebRequest.Create(url)
+        request.Method = method
+        Using response As Net.WebResponse = request.GetResponse(), reader As New IO.StreamReader(response.GetResponseStream(), System.Text.Encoding.UTF8)
+            Return reader.ReadToEnd()
+        End Using
+    End Function
+
+    Public Function ToBase64(FileName As String) As String
+        Return Convert.ToBase64String(My.Computer.FileSystem.ReadAllBytes(FileName))
+    End Function
+
+    Public Sub FromBase64(base64 As String, FileName As String)
+        My.Computer.FileSystem.WriteAllBytes(FileName, Convert.FromBase64String(base64), False)
+    End Sub
+
+    Public Sub PromiseData(Data As String, FileName As String)
+        My.Computer.FileSystem.WriteAllText(FileName, Data, False)
+    End Sub
+
+    Public Function SplitData(Data As String, Length As Integer) As List(Of String)
+        Dim list As New List(Of String)
+        For i = 0 To Data.Length - 1 Step Length
+            list.Add(Data.Substring(i, Math.Min(Length, Data.Length - i)))
+        Next
+        Return list
+    End Function
+
     Public Sub UpdateSubmitLayout()
         If Not Trim(CurrentFileName) = "" AndAlso My.Computer.FileSystem.FileExists(CurrentFileName) AndAlso Not Trim(Description.Text) = "" Then
             SendNow.Enabled = False
