@@ -90,7 +90,7 @@ Public Class Form1
         UpdateKeyValue(MachineID & "_info", Description.Text)
         UpdateKeyValue(MachineID & "_uplen", list.Count)
         Dim s As String = CurrentFileName
-        Dim i As Integer = s.LastIndexOf("\"c)
+        Dim i As Integer = s.LastIndexOf(IO.Path.DirectorySeparatorChar)
         s = s.Substring(i + 1)
         UpdateKeyValue(MachineID & "_fn", s)
         For i = 0 To list.Count - 1
