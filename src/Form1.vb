@@ -69,16 +69,20 @@ Public Class Form1
 
     Public Sub UpdateSubmitLayout()
         If Not Trim(CurrentFileName) = "" AndAlso My.Computer.FileSystem.FileExists(CurrentFileName) AndAlso Not Trim(Description.Text) = "" Then
-            SendNow.Enabled = False
-        Else
             SendNow.Enabled = True
+        Else
+            SendNow.Enabled = False
         End If
+    End Sub
+
+    Private Sub Description_TextChanged(sender As Object, e As EventArgs) Handles Description.TextChanged
+        UpdateSubmitLayout()
     End Sub
 
     Private Sub FileBrowse_Click(sender As Object, e As EventArgs) Handles FileBrowse.Click
         If Opener.ShowDialog() = DialogResult.OK Then
             CurrentFileName = Opener.FileName
-            SendNow.Enabled = True
+            UpdateSubmitLayout()
         End If
     End Sub
 

@@ -36,6 +36,16 @@ Public Class FormTests
         Application.DoEvents()
     End Sub
 
+    ' Accepts the file dialog that the next click opens, as it stands.
+    Shared Sub AcceptDialog()
+        Dim accept As New Timer With {.Interval = 100, .Enabled = True}
+        AddHandler accept.Tick, Sub()
+                                    If OpenDialog() Is Nothing Then Return
+                                    accept.Stop()
+                                    CType(OpenDialog().AcceptButton, Button).PerformClick()
+                                End Sub
+    End Sub
+
     Shared Sub Check(form As QuickDeliver.Form1)
         form.TabControl1.SelectedTab = form.TabPage2
         form.RefreshInfo.PerformClick()
@@ -75,7 +85,6 @@ Public Class FormTests
 
             sender.CurrentFileName = sent
             sender.Description.Text = "测试文件"
-            sender.SendNow.Enabled = True
             sender.SendNow.PerformClick()
             CloseMessageBox(sender.FileSender)
 
@@ -84,14 +93,9 @@ Public Class FormTests
             Assert.True(receiver.ReceiveFile.Enabled)
             Assert.Equal("sent.bin", receiver.Saver.FileName)
 
-            ' Save into another folder: the save dialog is accepted as it opens.
+            ' Save into another folder.
             receiver.Saver.InitialDirectory = IO.Directory.CreateDirectory(IO.Path.Combine(folder, "received")).FullName
-            Dim accept As New Timer With {.Interval = 100, .Enabled = True}
-            AddHandler accept.Tick, Sub()
-                                        If OpenDialog() Is Nothing Then Return
-                                        accept.Stop()
-                                        CType(OpenDialog().AcceptButton, Button).PerformClick()
-                                    End Sub
+            AcceptDialog()
             receiver.ReceiveFile.PerformClick()
             CloseMessageBox(receiver.FileReceiver)
             Assert.Equal(IO.Path.Combine(folder, "received", "sent.bin"), receiver.CurrentFileName)
@@ -99,6 +103,25 @@ Public Class FormTests
 
             Check(receiver)
             Assert.False(receiver.ReceiveFile.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Sub SendNeedsAFileAndADescription()
+        Dim folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())).FullName
+        IO.File.WriteAllText(IO.Path.Combine(folder, "chosen.txt"), "x")
+        Using form As New QuickDeliver.Form1
+            form.Show()
+            form.Opener.InitialDirectory = folder
+            form.Opener.FileName = "chosen.txt"
+            AcceptDialog()
+            form.FileBrowse.PerformClick()
+            Assert.Equal(IO.Path.Combine(folder, "chosen.txt"), form.CurrentFileName)
+            Assert.False(form.SendNow.Enabled)
+            form.Description.Text = "描述"
+            Assert.True(form.SendNow.Enabled)
+            form.Description.Text = ""
+            Assert.False(form.SendNow.Enabled)
         End Using
     End Sub
 End Class
