@@ -1,8 +1,6 @@
 Public Class FormTests
-    Shared ReadOnly Store As Integer = StartStore()
-
     ' Runs the store's stand-in on a free loopback port and sends the program's requests to it.
-    Shared Function StartStore() As Integer
+    Shared Sub New()
         Dim free As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         free.Start()
         Dim port As Integer = CType(free.LocalEndpoint, Net.IPEndPoint).Port
@@ -10,8 +8,7 @@ Public Class FormTests
         Dim server As New Threading.Thread(Sub() KeyValueStore.Serve(port)) With {.IsBackground = True}
         server.Start()
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & port)
-        Return port
-    End Function
+    End Sub
 
     Shared Sub WaitUntil(condition As Func(Of Boolean))
         Dim deadline As Date = Now.AddSeconds(60)
