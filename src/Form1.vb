@@ -25,15 +25,15 @@ Public Class Form1
     End Sub
 
     Public Sub UpdateKeyValue(Key As String, Value As String)
-        Dim url As String = PrefixURL & "update&tag=" & Key & "&value=" & Value
+        Dim url As String = PrefixURL & "update&tag=" & Uri.EscapeDataString(Key) & "&value=" & Uri.EscapeDataString(Value)
         MakeWebRequest(url, "GET")
     End Sub
 
     Public Function GetKeyValue(Key As String) As String
-        Dim url As String = PrefixURL & "get&tag=" & Key
+        Dim url As String = PrefixURL & "get&tag=" & Uri.EscapeDataString(Key)
         Dim result As String = MakeWebRequest(url, "GET")
         Try
-            Return Trim(Split(result.Remove(result.Length - 1).Remove(0, 1), ":")(1)).Remove(0, 1).Remove(Trim(Split(result.Remove(result.Length - 1).Remove(0, 1), ":")(1)).Remove(0, 1).Length - 1)
+            Return Trim(Split(result.Remove(result.Length - 1).Remove(0, 1), ":", 2)(1)).Remove(0, 1).Remove(Trim(Split(result.Remove(result.Length - 1).Remove(0, 1), ":", 2)(1)).Remove(0, 1).Length - 1)
         Catch ex As Exception
             Return ""
         End Try

@@ -81,12 +81,12 @@ Public Class FormTests
             Assert.False(receiver.ReceiveFile.Enabled)
 
             sender.CurrentFileName = sent
-            sender.Description.Text = "测试文件"
+            sender.Description.Text = "测试文件 A&B #1+1"
             sender.SendNow.PerformClick()
             CloseMessageBox(sender.FileSender)
 
             Check(receiver)
-            Assert.Equal("新文件：测试文件", receiver.CurrentFileReceiving.Text)
+            Assert.Equal("新文件：测试文件 A&B #1+1", receiver.CurrentFileReceiving.Text)
             Assert.True(receiver.ReceiveFile.Enabled)
             Assert.Equal("sent.bin", receiver.Saver.FileName)
 
