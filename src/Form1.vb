@@ -35,7 +35,7 @@ Public Class Form1
         Try
             Return Trim(Split(result.Remove(result.Length - 1).Remove(0, 1), ":", 2)(1)).Remove(0, 1).Remove(Trim(Split(result.Remove(result.Length - 1).Remove(0, 1), ":", 2)(1)).Remove(0, 1).Length - 1)
         Catch ex As Exception
-            Return ""
+            Throw New IO.InvalidDataException(result, ex)
         End Try
     End Function
 
@@ -138,6 +138,13 @@ Public Class Form1
         End If
     End Sub
 
+    Private Sub FileSender_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles FileSender.RunWorkerCompleted
+        If e.Error IsNot Nothing Then
+            StatusText.Text = "发送失败：" & e.Error.Message
+            UpdateSubmitLayout()
+        End If
+    End Sub
+
     Private Sub RefreshInfo_Click(sender As Object, e As EventArgs) Handles RefreshInfo.Click
         RefreshInfo.Enabled = False
         ProgressStatus.Style = ProgressBarStyle.Marquee
@@ -163,6 +170,13 @@ Public Class Form1
         End If
     End Sub
 
+    Private Sub FileReceiver_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles FileReceiver.RunWorkerCompleted
+        If e.Error IsNot Nothing Then
+            StatusText.Text = "接收失败：" & e.Error.Message
+            ReceiveFile.Enabled = True
+        End If
+    End Sub
+
     Private Sub UpdateChecker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles UpdateChecker.DoWork
         If GetKeyValue(MachineID & "_hasupdate") = "0" Then
             'has update
@@ -180,7 +194,7 @@ Public Class Form1
         Saver.FileName =
             NewFileName
         ReceiveFile.Enabled = HasUpdate
-        StatusText.Text = "就绪"
+        StatusText.Text = If(e.Error Is Nothing, "就绪", "检查更新失败：" & e.Error.Message)
         ProgressStatus.Style = ProgressBarStyle.Blocks
         RefreshInfo.Enabled = True
     End Sub

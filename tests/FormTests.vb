@@ -92,6 +92,14 @@ Public Class FormTests
 
             ' Save into another folder.
             receiver.Saver.InitialDirectory = IO.Directory.CreateDirectory(IO.Path.Combine(folder, "received")).FullName
+            ' The store can't be reached: the receiver says so and 接收文件 can be pressed again.
+            Dim store As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+            Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:1")
+            AcceptDialog()
+            receiver.ReceiveFile.PerformClick()
+            WaitUntil(Function() receiver.StatusText.Text.StartsWith("接收失败："))
+            Assert.True(receiver.ReceiveFile.Enabled)
+            Net.WebRequest.DefaultWebProxy = store
             AcceptDialog()
             receiver.ReceiveFile.PerformClick()
             CloseMessageBox(receiver.FileReceiver)
@@ -100,6 +108,12 @@ Public Class FormTests
 
             Check(receiver)
             Assert.False(receiver.ReceiveFile.Enabled)
+
+            ' The file is gone when 发送 is pressed: the sender says so.
+            sender.Description.Text = "又一个"
+            IO.File.Delete(sent)
+            sender.SendNow.PerformClick()
+            WaitUntil(Function() sender.StatusText.Text.StartsWith("发送失败："))
         End Using
     End Sub
 
