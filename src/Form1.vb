@@ -13,6 +13,7 @@ Public Class Form1
     End Property
     Public ReadOnly Property MachineID As String
         Get
+            If InvokeRequired Then Return Invoke(New Func(Of String)(Function() ReceiverName.Text))
             Return ReceiverName.Text
         End Get
     End Property
@@ -91,7 +92,7 @@ Public Class Form1
         PromiseData(base64, "D:\base64sending.txt")
         Dim list As List(Of String) = SplitData(base64, 256)
         UpdateKeyValue(MachineID & "_hasupdate", "0")
-        UpdateKeyValue(MachineID & "_info", Description.Text)
+        UpdateKeyValue(MachineID & "_info", e.Argument)
         UpdateKeyValue(MachineID & "_uplen", list.Count)
         Dim s As String = CurrentFileName
         Dim i As Integer = s.LastIndexOf(IO.Path.DirectorySeparatorChar)
@@ -116,7 +117,7 @@ Public Class Form1
         Dim base64 As String = SB.ToString
         PromiseData(base64, "D:\base64decoding.txt")
         FileReceiver.ReportProgress(70)
-        FromBase64(base64, CurrentFileName)
+        FromBase64(base64, e.Argument)
         FileReceiver.ReportProgress(90)
         UpdateKeyValue(MachineID & "_hasupdate", "1")
         FileReceiver.ReportProgress(100)
@@ -125,7 +126,7 @@ Public Class Form1
 
     Private Sub SendNow_Click(sender As Object, e As EventArgs) Handles SendNow.Click
         StatusText.Text = "请稍等..."
-        FileSender.RunWorkerAsync()
+        FileSender.RunWorkerAsync(Description.Text)
         SendNow.Enabled = False
     End Sub
 
@@ -155,8 +156,7 @@ Public Class Form1
     Private Sub ReceiveFile_Click(sender As Object, e As EventArgs) Handles ReceiveFile.Click
         If Saver.ShowDialog() = DialogResult.OK Then
             StatusText.Text = "请稍等..."
-            CurrentFileName = Saver.FileName
-            FileReceiver.RunWorkerAsync()
+            FileReceiver.RunWorkerAsync(Saver.FileName)
             ReceiveFile.Enabled = False
         End If
     End Sub

@@ -103,8 +103,7 @@ Public Class FormTests
             AcceptDialog()
             receiver.ReceiveFile.PerformClick()
             CloseMessageBox(receiver.FileReceiver)
-            Assert.Equal(IO.Path.Combine(folder, "received", "sent.bin"), receiver.CurrentFileName)
-            Assert.Equal(bytes, IO.File.ReadAllBytes(receiver.CurrentFileName))
+            Assert.Equal(bytes, IO.File.ReadAllBytes(IO.Path.Combine(folder, "received", "sent.bin")))
 
             Check(receiver)
             Assert.False(receiver.ReceiveFile.Enabled)
