@@ -56,7 +56,7 @@ Public Class Form1
         My.Computer.FileSystem.WriteAllBytes(FileName, Convert.FromBase64String(base64), False)
     End Sub
 
-    Public Sub PromiseData(Data As String, FileName As String)
+    Public Sub SaveData(Data As String, FileName As String)
         My.Computer.FileSystem.WriteAllText(FileName, Data, False)
     End Sub
 
@@ -89,7 +89,7 @@ Public Class Form1
 
     Private Sub FileSender_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles FileSender.DoWork
         Dim base64 As String = ToBase64(CurrentFileName)
-        PromiseData(base64, "D:\base64sending.txt")
+        SaveData(base64, "D:\base64sending.txt")
         Dim list As List(Of String) = SplitData(base64, 256)
         UpdateKeyValue(MachineID & "_hasupdate", "0")
         UpdateKeyValue(MachineID & "_info", e.Argument)
@@ -115,7 +115,7 @@ Public Class Form1
         Next
         SB.Replace(" ", "+")
         Dim base64 As String = SB.ToString
-        PromiseData(base64, "D:\base64decoding.txt")
+        SaveData(base64, "D:\base64decoding.txt")
         FileReceiver.ReportProgress(70)
         FromBase64(base64, e.Argument)
         FileReceiver.ReportProgress(90)
