@@ -191,8 +191,7 @@ Public Class Form1
 
     Private Sub UpdateChecker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles UpdateChecker.RunWorkerCompleted
         CurrentFileReceiving.Text = NewFileDescription
-        Saver.FileName =
-            NewFileName
+        Saver.FileName = NewFileName
         ReceiveFile.Enabled = HasUpdate
         StatusText.Text = If(e.Error Is Nothing, "就绪", "检查更新失败：" & e.Error.Message)
         ProgressStatus.Style = ProgressBarStyle.Blocks
